@@ -117,7 +117,7 @@ Public Class WindowTests
     <InlineData("Esc")>
     Sub ExitOrEscClosesTheWindow(key As String)
         Using user As New User(Sub(window)
-                                   Dim escape As Message = Message.Create(window.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero)
+                                   Dim escape As Message = Message.Create(window.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero) ' WM_KEYDOWN
                                    If key = "Exit" Then User.Click(Nothing, "Exit")(window) Else window.PreProcessMessage(escape)
                                End Sub)
             md_Commands.EduFinder()
