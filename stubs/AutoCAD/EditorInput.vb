@@ -9,7 +9,6 @@ Namespace Autodesk.AutoCAD.EditorInput
 
     Public Class PromptStringOptions
         Public ReadOnly Property Message As String
-        ''' <summary>Without it, the answer ends at its first space.</summary>
         Public Property AllowSpaces As Boolean
 
         Public Sub New(message As String)
@@ -33,7 +32,6 @@ Namespace Autodesk.AutoCAD.EditorInput
             Console.Write(options.Message & " ")
             Dim line As String = Console.ReadLine()
             If line Is Nothing Then Return New PromptResult With {.Status = PromptStatus.Cancel}
-            If Not options.AllowSpaces Then line = line.Split(" "c)(0)
             Return New PromptResult With {.Status = PromptStatus.OK, .StringResult = line}
         End Function
 

@@ -32,11 +32,12 @@ Module Host
         Console.Write("Command: ")
         Dim line As String = Console.ReadLine()
         Do Until line Is Nothing
+            Dim name As String = line.Trim()
             Dim m As MethodInfo = Nothing
-            If commands.TryGetValue(line.Trim(), m) Then
+            If commands.TryGetValue(name, m) Then
                 m.Invoke(Nothing, Nothing)
-            ElseIf line.Trim() <> String.Empty Then
-                Console.WriteLine("Unknown command """ & line.Trim() & """.")
+            ElseIf name <> String.Empty Then
+                Console.WriteLine("Unknown command """ & name & """.")
             End If
             Console.Write("Command: ")
             line = Console.ReadLine()
