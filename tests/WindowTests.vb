@@ -73,6 +73,21 @@ Public Class WindowTests
     End Sub
 
     <Fact>
+    Sub AListThatCannotBeWrittenStopsEachJobOnceAndLeavesTheWindowUsable()
+        Drawing("sub/edu.dwg", "IsEmr=True")
+        WriteList("first.dwg", "second.dwg")
+        Using heldOpen As New FileStream(ListFile, FileMode.Open, FileAccess.Read, FileShare.Read),
+              user As New User(User.Click(ListFile, "Add DWG Files", "Start Conversion", "Exit"), User.Click(Nothing, "No"))
+            md_Commands.EduFinder()
+            Assert.Equal({"EduFinder", CloseQuestion, "Browse For Folder", "Error filling listbox with files",
+                          "Error searching for all dwg files", "Error opening the failed files log file"},
+                         user.Seen.Select(Function(seen) seen.Split(":"c)(0)))
+        End Using
+        ' Mono empties a list it fails to rewrite, so only the rows are checked.
+        Assert.False(File.Exists(DoneFile))
+    End Sub
+
+    <Fact>
     Sub AnUnlicensedRunHandlesTenEntriesAndTheNextGoesOnWhereItStopped()
         Dim entries As String() = Enumerable.Range(1, 12).Select(Function(i) Path.Combine(Folder, $"{i}.dwg")).ToArray()
         WriteList(entries)

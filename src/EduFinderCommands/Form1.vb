@@ -118,7 +118,7 @@ Public Class Form1
 
             Catch ex As Exception
                 MessageBox.Show("Error filling listbox with files: " & ex.Message, sTitle)
-                Exit Sub
+                Throw
 
             End Try
             ' The count message is shown only when the run will not continue into processing.
@@ -156,9 +156,10 @@ Public Class Form1
             Me.TextBoxFileList.Enabled = True
             Me.ButtonStart.Enabled = True
             System.Threading.Thread.Sleep(100)
-            ' Starts processing the new list straight away.
+            ' Starts processing the new list straight away, then closes the form.
             If bClose = True Then
                 ButtonStart_Click(sender, e)
+                Me.Close()
             End If
 
         Catch ex As Exception
@@ -318,6 +319,7 @@ Public Class Form1
                         End If
                     Catch ex As Exception
                         MessageBox.Show("Error opening the failed files log file: " & ex.Message, sTitle)
+                        GoTo Not_Found
                     End Try
 
                     Dim bNew As Boolean = False
@@ -372,7 +374,8 @@ Public Class Form1
 
                 Loop While md_Commands._isInitialized OrElse bShow OrElse lCounter < 10
                 MessageBox.Show("All files were read!", sTitle)
-' Stop, a missing list and validation failures jump here and skip the completion message.
+' Stop, a missing list, a list that cannot be rewritten and validation failures jump here and
+' skip the completion message.
 Not_Found:
 
             Catch ex As Exception

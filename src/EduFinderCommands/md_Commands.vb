@@ -81,6 +81,7 @@ Namespace EduFinderCommands
                 bDialog = True
                 Dim sod As New Form1
                 sod.ShowDialog()
+                sod.Dispose()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 ' Only AutoCAD runtime exceptions are reported here; other exceptions propagate to
                 ' AutoCAD.
@@ -99,6 +100,7 @@ Namespace EduFinderCommands
                 bDialog = False
                 Dim sod As New Form1
                 sod.ShowDialog()
+                sod.Dispose()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 MessageBox.Show(UiStrings.ErrorMessage() & ex.Message, sTitle)
             End Try
@@ -287,8 +289,8 @@ Namespace EduFinderCommands
                     Dim s2 As String
                     For Each s2 In _DirectoryMask
                         alDirectories.AddRange(BaseDirectory.GetDirectories(s2))
-                        _Directories.AddRange(alDirectories)
                     Next
+                    _Directories.AddRange(alDirectories)
 
                     ' should we search recursively into the sub-directories
                     '
