@@ -259,20 +259,19 @@ Public Class Form1
 
                     'Listbox file
                     Dim sLogFile As String = Me.TextBoxFileList.Text
-                    ' This is the path of DoneDWGs.csv beside the list file, not a folder.
-                    Dim sSaveFolder As String = IO.Path.GetDirectoryName(Me.TextBoxFileList.Text) & "\DoneDWGs.csv"
+                    Dim sDoneFile As String = IO.Path.GetDirectoryName(Me.TextBoxFileList.Text) & "\DoneDWGs.csv"
 
                     If System.IO.File.Exists(sLogFile) = False Then
                         GoTo Not_Found
                     End If
 
-                    If sSaveFolder = String.Empty Then
+                    If sDoneFile = String.Empty Then
                         MessageBox.Show("No failedlog file file specified!", sTitle)
                         GoTo Not_Found
                     End If
 
-                    If System.IO.Directory.Exists(IO.Path.GetDirectoryName(sSaveFolder)) = False Then
-                        MessageBox.Show("Directory to store log file does not exist: " & IO.Path.GetDirectoryName(sSaveFolder) & "!", sTitle)
+                    If System.IO.Directory.Exists(IO.Path.GetDirectoryName(sDoneFile)) = False Then
+                        MessageBox.Show("Directory to store log file does not exist: " & IO.Path.GetDirectoryName(sDoneFile) & "!", sTitle)
                         GoTo Not_Found
                     End If
 
@@ -325,11 +324,11 @@ Public Class Form1
                     Dim bNew As Boolean = False
                     ' The header is written only when DoneDWGs.csv does not exist yet, so repeated
                     ' runs append under one header.
-                    If System.IO.File.Exists(sSaveFolder) = False Then
+                    If System.IO.File.Exists(sDoneFile) = False Then
                         bNew = True
                     End If
 
-                    Using sw As New StreamWriter(sSaveFolder, True, Encoding.Unicode)
+                    Using sw As New StreamWriter(sDoneFile, True, Encoding.Unicode)
                         'Write headers if necessary
                         If bNew = True Then
                             ' Semicolon-separated with six columns. A missing file gives a row
