@@ -291,14 +291,14 @@ Public Class Form1
 
                     Dim sFile As String = aFiles(0)
                     Dim bExistFile As Boolean = False
-                    Dim sSafetyCopyOK As String = String.Empty
-                    Dim bIsEDU As Boolean = False
                     Dim sAuthor As String = String.Empty
+                    Dim bIsEDU As Boolean = False
+                    Dim sError As String = String.Empty
 
                     ' An empty or missing path still gets a row, marked "File does not exist".
                     If sFile <> String.Empty AndAlso IO.File.Exists(sFile) = True Then
                         bExistFile = True
-                        bIsEDU = ReadInfoDwg(sFile, sAuthor, sSafetyCopyOK)
+                        bIsEDU = ReadInfoDwg(sFile, sError, sAuthor)
                     End If
 
                     ' The entry leaves the list before its row is written to DoneDWGs.csv. When
@@ -342,7 +342,7 @@ Public Class Form1
                         Try
                             Dim fi As New IO.FileInfo(sFile)
                             If bExistFile = True Then
-                                sw.WriteLine(Path.GetFileName(sFile) & ";" & Path.GetDirectoryName(sFile) & ";" & bIsEDU.ToString & ";" & fi.LastWriteTime.ToString & ";" & sSafetyCopyOK & ";" & sAuthor)
+                                sw.WriteLine(Path.GetFileName(sFile) & ";" & Path.GetDirectoryName(sFile) & ";" & bIsEDU.ToString & ";" & fi.LastWriteTime.ToString & ";" & sAuthor & ";" & sError)
                             Else
                                 sw.WriteLine(Path.GetFileName(sFile) & ";" & Path.GetDirectoryName(sFile) & ";" & ";" & ";" & "File does not exist")
                             End If
@@ -410,19 +410,19 @@ Not_Found:
     ''' exception the message goes into the first ByRef argument and False is returned. Other
     ''' exceptions reach the caller and end the whole run.
     ''' </summary>
-    Private Function ReadInfoDwg(ByVal sFileName As String, ByRef sSafetyCopyError As String, ByRef sAuthorError As String) As Boolean
-        sSafetyCopyError = String.Empty
+    Private Function ReadInfoDwg(ByVal sFileName As String, ByRef sError As String, ByRef sAuthor As String) As Boolean
+        sError = String.Empty
 
         Using dbx As New Database(False, True)
             Try
                 ' Read sharing lets other sessions keep the drawing open while it is read.
                 dbx.ReadDwgFile(sFileName, FileOpenMode.OpenForReadAndReadShare, False, Nothing)
-                sAuthorError = dbx.SummaryInfo.Author
+                sAuthor = dbx.SummaryInfo.Author
                 Return dbx.IsEmr
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                sSafetyCopyError = ex.Message
-                sAuthorError = String.Empty
+                sError = ex.Message
+                sAuthor = String.Empty
 
             End Try
         End Using
