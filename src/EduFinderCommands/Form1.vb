@@ -130,8 +130,7 @@ Public Class Form1
                         Case 1
                             MessageBox.Show("Added 1 file to the list", sTitle)
                         Case Else
-                            Dim iDWGFiles As Integer = oFiles.Files.Count
-                            MessageBox.Show(iDWGFiles.ToString & " files were added to the list", sTitle)
+                            MessageBox.Show(oFiles.Files.Count.ToString & " files were added to the list", sTitle)
                     End Select
                 Else
                     Select Case oFiles.Files.Count
