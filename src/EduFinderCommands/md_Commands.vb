@@ -286,9 +286,9 @@ Namespace EduFinderCommands
                     ' and add to the list
                     '
                     Dim alDirectories As New ArrayList
-                    Dim s2 As String
-                    For Each s2 In _DirectoryMask
-                        alDirectories.AddRange(BaseDirectory.GetDirectories(s2))
+                    Dim sDirMask As String
+                    For Each sDirMask In _DirectoryMask
+                        alDirectories.AddRange(BaseDirectory.GetDirectories(sDirMask))
                     Next
                     _Directories.AddRange(alDirectories)
 
